@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="dataintegrityerror.aspx.vb" Inherits="error_dataintegrityerror" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="dataintegrityerror.aspx.vb" Inherits="error_dataintegrityerror" %>
 
 <!DOCTYPE html>
 
