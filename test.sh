@@ -3,8 +3,8 @@
 set -e
 cd "$(dirname "$0")"
 apt-get update && DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete mono-fastcgi-server4 nginx-light
-cp tests/testsession.aspx src/
 bash start.sh
+cp tests/testsession.aspx src/
 dotnet build tests/Tests.vbproj
 # The first request compiles the page.
 curl -sf --retry 30 --retry-delay 2 --retry-connrefused -o /dev/null http://127.0.0.1:8080/custom_error_pages/dataintegrityerror.aspx
